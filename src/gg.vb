@@ -1,0 +1,20 @@
+Public Module gg
+
+    Private Const HexChars As String = "0123456789ABCDEF"
+
+    Friend Const MMRESULT_NOERROR As UInteger = 0
+    Public Const BufferSize As Integer = 512
+    Public Const BufferCount As Integer = 64
+    Public Const MaxErrorLength As Integer = 256
+    ''' <summary>
+    ''' NoDevice is what the device-id lookups in g01 return when no id can be obtained.
+    ''' </summary>
+    Public Const NoDevice As Integer = -1
+    Public Const NoError As Integer = 0
+
+    Public Enum MidiDeviceType
+        Input
+        Output
+    End Enum
+
+End Module

@@ -1,0 +1,46 @@
+Imports System.Runtime.InteropServices
+
+#Region "Windows32"
+
+''' <summary>
+''' Field order and sizes must match the native MIDIHDR; IntPtr fields follow the 32- or 64-bit
+''' pointer size.
+''' </summary>
+<StructLayout(LayoutKind.Sequential)>
+Friend Structure MIDIHDR
+    Public lpData As IntPtr '16ビットのポインタ.
+    Public BufferLength As Integer 'バッファのサイズ.
+    Public BytesRecorded As Integer '実際に保存されたデータのサイズ.
+    Public dwUser As IntPtr 'ドライバが使用するデータ.
+    Public flags As HeaderFlag 'フラグ.
+    Public lpNext As IntPtr '16ビットのポインタ.
+    Public reserved As IntPtr ' (DWORD_PTR)
+    Public Offset As Integer
+    ''' <summary>
+    ''' The marshaler needs exactly four elements here, or the structure size no longer matches.
+    ''' </summary>
+    <MarshalAs(UnmanagedType.ByValArray, SizeConst:=4)>
+    Public dwReserved() As IntPtr 'DWORD_PTR dwReserved[4];
+End Structure
+
+''' <summary>
+''' Each member reuses its CALLBACKMSG code, so a callback message value converts directly.
+''' </summary>
+Friend Enum MIM_ As UInteger
+    None = 0
+    OPEN = CALLBACKMSG.MIM_OPEN
+    CLOSE = CALLBACKMSG.MIM_CLOSE
+    DATA = CALLBACKMSG.MIM_DATA
+    LONGDATA = CALLBACKMSG.MIM_LONGDATA
+    [ERROR] = CALLBACKMSG.MIM_ERROR
+    LONGERROR = CALLBACKMSG.MIM_LONGERROR
+End Enum
+
+Friend Enum MOM_ As UInteger
+    None = 0
+    OPEN = CALLBACKMSG.MOM_OPEN
+    CLOSE = CALLBACKMSG.MOM_CLOSE
+    DONE = CALLBACKMSG.MOM_DONE
+End Enum
+
+#End Region
