@@ -636,13 +636,13 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Loads the built-in InitByte dump and shows it, expecting &amp;H12BE (4798) data bytes.
+    ''' Loads the built-in InitByte dump and shows it, expecting &amp;H12C6 (4806) data bytes.
     ''' </summary>
     Private Sub Initializer()
         Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         iReadFileSize = 5499
         ReDim byteBuffer(iReadFileSize - 1)
-        ibyteDataLength = &H12BE
+        ibyteDataLength = &H12C6
         ReDim byteData(ibyteDataLength - 1)
         byteBuffer = InitByte
 
@@ -662,7 +662,7 @@ Public Class Form1
         Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         iReadFileSize = 5499
         ReDim byteBuffer(iReadFileSize - 1)
-        ibyteDataLength = &H12BE
+        ibyteDataLength = &H12C6
         ReDim byteData(ibyteDataLength - 1)
         byteBuffer = InitByte
 
@@ -1095,6 +1095,39 @@ Public Class Form1
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         gridclear()
+    End Sub
+
+    ''' <summary>
+    ''' True where that step of the part holds a note (below 128).
+    ''' </summary>
+    Private Function noteExist(ByVal iPart As Integer, ByVal iStep As Integer) As Boolean
+        Return get_note(iStep, iPart) < 128
+    End Function
+
+    Private Sub gridclear()
+        For Each row As DataGridViewRow In DataGridView1.Rows
+            For Each cell As DataGridViewCell In row.Cells
+                cell.Value = Nothing
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Shows the part's notes: the gate time of each step with a note goes into the cell at row
+    ''' 127 - note, column step. With bSelectSound the part's wave and OSC type are selected too.
+    ''' </summary>
+    Private Sub extract_synth(ByVal iPart As Integer, ByVal bSelectSound As Boolean)
+        gridclear()
+        For iStep As Integer = 0 To 127
+            If noteExist(iPart, iStep) Then
+                DataGridView1.Rows(127 - get_note(iStep, iPart)).Cells(iStep).Value = gatetable(get_gate(iStep, iPart))
+            End If
+        Next
+        If bSelectSound Then
+            ComboBox1wave.SelectedIndex = byteData(&H102 + iPart * &H114)
+            ComboBox2osc.SelectedIndex = byteData(&H102 + iPart * &H114 + 2)
+        End If
+        DataGridView1.Refresh()
     End Sub
 
     ''' <summary>
@@ -1879,9 +1912,9 @@ Public Class Form1
 
             fnametmp = fnametmp.Substring(fnametmp.Length - 8, 8)
             TextBox1.Text = fnametmp.ToUpper
-            byteData(15) = Form3SMFREAD.pgBaseNote()
+            byteData(15) = Form3SMFREAD.pgBaseNote
 
-            TextBox6scalenote.Text = notetable(Form3SMFREAD.pgBaseNote())
+            TextBox6scalenote.Text = notetable(Form3SMFREAD.pgBaseNote)
             ComboBox3scale.SelectedIndex = arpeggiator_scale()
 
             extract_synth(gSynthPart, True)
@@ -1896,8 +1929,8 @@ Public Class Form1
     ''' </summary>
     Public Function arpeggiator_scale() As Integer
         Dim i1, i2, i3 As Integer
-        i1 = Form3SMFREAD.pgBaseNote()
-        i2 = Form3SMFREAD.pg2ndNote()
+        i1 = Form3SMFREAD.pgBaseNote
+        i2 = Form3SMFREAD.pg2ndNote
         i3 = i2 - i1
         ' Mod keeps the sign, so a second note 3 below the base gives -3 and falls to Case Else.
         Select Case i3 Mod 12
@@ -1922,7 +1955,7 @@ Public Class Form1
     Private Sub dumpsmf(ByRef mididata As MidiData)
         Dim x As Integer
         Dim trk As NextMidi.Data.Track.MidiTrack
-        Dim me1 As MidiEvent
+        Dim me1 As NextMidi.DataElement.MidiEvent
 
         Dim n As NoteEvent
         x = 0
@@ -1958,7 +1991,7 @@ Public Class Form1
         Dim bytedatamax As Byte
         Dim bHasNote As Boolean = False
         Dim scText As String
-        Dim me1 As MidiEvent
+        Dim me1 As NextMidi.DataElement.MidiEvent
         Dim MaxResolution As Int32
         Dim resultStr As String
 

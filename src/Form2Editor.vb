@@ -385,7 +385,7 @@ Public Class Form2Editor
     Public pBeat8 As Boolean
     Public pBeat16 As Boolean
 
-    Dim notetable_sub(256) As String
+    Dim notetable_sub(255) As String
 
     Public pbCanceled As Boolean
 End Class

@@ -136,7 +136,7 @@ Public Class Form3SMFREAD
                     Next
 
                     Dim noteData As NoteEvent
-                    For Each Evt As MidiEvent In track.GetData(Of NoteEvent)()
+                    For Each Evt As NextMidi.DataElement.MidiEvent In track.GetData(Of NoteEvent)()
 
                         noteData = Evt
                         msr = Int(Evt.Tick / (pnResolution * 4))

@@ -39,7 +39,7 @@ Public Class MidiInputDevice
 #Region "Event routines"
 
     Public Event LongMsgReceived As EventHandler(Of LongMsgReceivedEventArgs)
-    Public Event ErrorMsgReceived As EventHandler(Of ErrorMsgReceivedEventArgs)
+    Public Event ErrorMsgReceived As EventHandler(Of InputErrorMsgReceivedEventArgs)
     Public Event ShortMsgReceived As EventHandler(Of ShortMsgReceivedEventArgs)
     Public Event TimingClockReceived As EventHandler
     Public Event SystemMsgReceived As EventHandler(Of SystemMsgReceivedEventArgs)
@@ -109,7 +109,7 @@ Public Class MidiInputDevice
             ' after each return.
             ResultCheck(DeviceHandle.AddBuffer(DeviceHeader.HeaderPointer))
         Else
-            Throw New ArgumentException(g02.GetMmResultErrorText(ret))
+            Throw New ArgumentException(g01.GetInputErrorString(ret))
         End If
     End Sub
 
@@ -122,7 +122,7 @@ Public Class MidiInputDevice
         RaiseEvent TimingClockReceived(Me, e)
     End Sub
 
-    Protected Overridable Sub OnErrorMsgReceived(e As ErrorMsgReceivedEventArgs)
+    Protected Overridable Sub OnErrorMsgReceived(e As InputErrorMsgReceivedEventArgs)
         'Called when error message is received
         RaiseEvent ErrorMsgReceived(Me, e)
     End Sub
@@ -226,7 +226,7 @@ Public Class MidiInputDevice
         ' value1 is the packed message with the status in its low byte, so And &HF0 gives the
         ' message type. For example &H00403C90 gives &H90.
         Select Case DirectCast(value1 And &HF0, MidiEvent)
-            Case MidiEvent.NoteOff To MidiEvent.PitchWheel
+            Case MidiEvent.NoteOff To MidiEvent.PitchBend
                 Dim e As New ShortMsgReceivedEventArgs(value1, value2)
                 OnShortMsgReceived(e)
             Case MidiEvent.System
@@ -272,7 +272,7 @@ Public Class MidiInputDevice
     Private Sub ResultCheck(value As MMRESULT)
 
         If value <> MMRESULT_NOERROR Then
-            Dim e As New ErrorMsgReceivedEventArgs(CInt(value), MidiDeviceType.Input)
+            Dim e As New InputErrorMsgReceivedEventArgs(CInt(value))
             OnErrorMsgReceived(e)
         End If
 

@@ -105,3 +105,75 @@ Public Enum MidiChannel As Integer
     CH15 = &HE
     CH16 = &HF
 End Enum
+
+''' <summary>
+''' The winmm result codes (MMSYSERR_* and MIDIERR_*).
+''' </summary>
+Friend Enum MMRESULT As UInteger
+    NOERROR = 0
+    [ERROR] = 1
+    BADDEVICEID = 2
+    NOTENABLED = 3
+    ALLOCATED = 4
+    INVALHANDLE = 5
+    NODRIVER = 6
+    NOMEM = 7
+    NOTSUPPORTED = 8
+    BADERRNUM = 9
+    INVALFLAG = 10
+    INVALPARAM = 11
+    HANDLEBUSY = 12
+    MIDIERR_UNPREPARED = 64
+    MIDIERR_STILLPLAYING = 65
+    MIDIERR_NOMAP = 66
+    MIDIERR_NOTREADY = 67
+    MIDIERR_NODEVICE = 68
+    MIDIERR_INVALIDSETUP = 69
+    MIDIERR_BADOPENMODE = 70
+    MIDIERR_DONT_CONTINUE = 71
+End Enum
+
+''' <summary>
+''' The winmm error values a MIDI device reports, as IMidiErrorMsg.Code.
+''' </summary>
+Public Enum MidiErrorValues As Integer
+    NoError = MMRESULT.NOERROR
+    GeneralError = MMRESULT.ERROR
+    BadDeviceId = MMRESULT.BADDEVICEID
+    NotEnabled = MMRESULT.NOTENABLED
+    Allocated = MMRESULT.ALLOCATED
+    InvalidHandle = MMRESULT.INVALHANDLE
+    NoDriver = MMRESULT.NODRIVER
+    NoMemory = MMRESULT.NOMEM
+    NotSupported = MMRESULT.NOTSUPPORTED
+    BadErrorNumber = MMRESULT.BADERRNUM
+    InvalidFlag = MMRESULT.INVALFLAG
+    InvalidParameter = MMRESULT.INVALPARAM
+    HandleBusy = MMRESULT.HANDLEBUSY
+    Unprepared = MMRESULT.MIDIERR_UNPREPARED
+    StillPlaying = MMRESULT.MIDIERR_STILLPLAYING
+    NoMap = MMRESULT.MIDIERR_NOMAP
+    NotReady = MMRESULT.MIDIERR_NOTREADY
+    NoDevice = MMRESULT.MIDIERR_NODEVICE
+    InvalidSetup = MMRESULT.MIDIERR_INVALIDSETUP
+    BadOpenMode = MMRESULT.MIDIERR_BADOPENMODE
+    DontContinue = MMRESULT.MIDIERR_DONT_CONTINUE
+End Enum
+
+''' <summary>
+''' The MIDI system status bytes.
+''' </summary>
+Public Enum SystemStatus As Integer
+    SystemExclusive = &HF0
+    TimeCodeQuarterFrame = &HF1
+    SongPositionPointer = &HF2
+    SongSelect = &HF3
+    TuneRequest = &HF6
+    EndOfExclusive = &HF7
+    TimingClock = &HF8
+    Start = &HFA
+    [Continue] = &HFB
+    [Stop] = &HFC
+    ActiveSensing = &HFE
+    SystemReset = &HFF
+End Enum

@@ -160,7 +160,7 @@ Public Module g01
     ''' <summary>
     ''' Gets the system assigned device ID for an open midi output device.
     ''' </summary>
-    Public Function GetSystemOutputDeviceId(midiOutDev As MidiInputDevice) As Integer
+    Public Function GetSystemOutputDeviceId(midiOutDev As MidiOutputDevice) As Integer
 
         If midiOutDev Is Nothing Then Return NoDevice
         If Not midiOutDev.Connected Then Return NoDevice
@@ -359,6 +359,15 @@ Public Module g01
     Friend ReadOnly Property HeaderType As Type
         Get
             Return GetType(MIDIHDR)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The size of the native MIDIHDR, passed with every header call.
+    ''' </summary>
+    Friend ReadOnly Property HeaderSize As Integer
+        Get
+            Return Marshal.SizeOf(HeaderType)
         End Get
     End Property
 

@@ -44,7 +44,7 @@ Friend NotInheritable Class HMIDIIN
         Dim DeviceCallbackProc As IntPtr = Marshal.GetFunctionPointerForDelegate(inProc)
         'Open Handle and assign MME in Device 
         ret = NativeMethods.midiInOpen(handle, devId, DeviceCallbackProc,
-                                       New IntPtr(devId), MidiInOpenFlags.CALLBACK_FUNCTION)
+                                       New IntPtr(devId), CallbackOptions.Function)
 
         ' Record result of this function...
         If ret <> MMRESULT_NOERROR Then

@@ -43,4 +43,31 @@ Friend Enum MOM_ As UInteger
     DONE = CALLBACKMSG.MOM_DONE
 End Enum
 
+''' <summary>
+''' Native MIDIINCAPS; CharSet.Auto like the DllImports that fill it.
+''' </summary>
+<StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)>
+Friend Structure MIDIINCAPS
+    Public wMid As UShort
+    Public wPid As UShort
+    Public vDriverVersion As UInteger
+    <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=32)>
+    Public szPname As String
+    Public dwSupport As UInteger
+End Structure
+
+<StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)>
+Friend Structure MIDIOUTCAPS
+    Public wMid As UShort
+    Public wPid As UShort
+    Public vDriverVersion As UInteger
+    <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=32)>
+    Public szPname As String
+    Public wTechnology As UShort
+    Public wVoices As UShort
+    Public wNotes As UShort
+    Public wChannelMask As UShort
+    Public dwSupport As UInteger
+End Structure
+
 #End Region
