@@ -41,7 +41,8 @@ Friend Module TestSupport
                 If TypeOf a Is Action(Of Form) Then
                     CType(a, Action(Of Form))(top)
                 ElseIf top.Controls.OfType(Of Label)().Any(Function(l) l.Text = "File name:") Then
-                    top.Controls.OfType(Of ComboBox)().First().Text = CStr(a)
+                    Dim label = top.Controls.OfType(Of Label)().First(Function(l) l.Text = "File name:")
+                    top.Controls.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First().Text = CStr(a)
                     top.AcceptButton.PerformClick()
                 Else
                     top.Controls.OfType(Of Button)().First(Function(b) b.Text = CStr(a)).PerformClick()
