@@ -339,9 +339,9 @@ Public Class Form2Editor
 
                 changed_adr = adr + (copyto - j) * 16
 
-                ' Results outside notes 0 to 127, or outside the pattern, are skipped, and the
-                ' target step keeps its old data.
-                If changed_note >= 0 And changed_note < 128 And changed_adr >= 0 And changed_adr < 128 Then
+                ' Empty steps (128), results outside notes 0 to 127, or outside the pattern, are
+                ' skipped, and the target step keeps its old data.
+                If get_note(adr, gSynthPart) < 128 And changed_note >= 0 And changed_note < 128 And changed_adr >= 0 And changed_adr < 128 Then
                     change_data(changed_adr, get_gate(adr, gSynthPart), changed_note, gSynthPart)
 
                 End If

@@ -187,7 +187,10 @@ Public Class PatternTests
     Public Sub Job7_MotionValuesAndOperationsAreWritten()
         Dim f = NewMainForm()
         Try
-            InitPattern(f)
+            ' A pattern whose motion steps are all 0, shown as a read pattern is.
+            byteData = New Byte(4805) {}
+            CallPrivate(f, "extract_data")
+            CallPrivate(f, "change_parts_enable", True)
             f.DataGridView2.CurrentCell = f.DataGridView2.Rows(2).Cells(5)
             f.ComboBox1ope.SelectedIndex = 35
             Assert.Equal(New Byte() {0, 35}, byteData.Skip(1686 + 260).Take(2).ToArray())
@@ -201,6 +204,7 @@ Public Class PatternTests
             f.ListBox3Chord.SelectedIndex = 7
             f.Button6chw.PerformClick()
             Assert.Equal(56, byteData(1688 + 260 + 5))
+            Assert.NotEqual(Color.DarkBlue, f.DataGridView2.Rows(2).Cells(5).Style.BackColor)
             f.Button6chE.PerformClick()
             Assert.Equal(&H80, byteData(1688 + 260 + 5))
             Assert.Equal(Color.DarkBlue, f.DataGridView2.Rows(2).Cells(5).Style.BackColor)

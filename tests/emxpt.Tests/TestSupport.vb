@@ -19,6 +19,9 @@ End Class
 
 Friend Module TestSupport
 
+    ''' <summary>The texts of the message boxes Answer has answered.</summary>
+    Friend ReadOnly Messages As New List(Of String)
+
     ''' <summary>
     ''' Answers the next modal dialogs in order, as a user would: a String answers a message box
     ''' by its button text, or a file dialog with that path; an Action(Of Form) works the dialog.
@@ -38,13 +41,16 @@ Friend Module TestSupport
                 If top Is Nothing Then Return
                 handled.Add(top)
                 Dim a As Object = queue.Dequeue()
+                ' Work that opens further dialogs runs after this tick, so that the timer ticks on.
                 If TypeOf a Is Action(Of Form) Then
-                    CType(a, Action(Of Form))(top)
+                    top.BeginInvoke(CType(a, Action(Of Form)), top)
                 ElseIf top.Controls.OfType(Of Label)().Any(Function(l) l.Text = "File name:") Then
                     Dim label = top.Controls.OfType(Of Label)().First(Function(l) l.Text = "File name:")
                     top.Controls.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First().Text = CStr(a)
-                    top.AcceptButton.PerformClick()
+                    top.BeginInvoke(New Action(AddressOf top.AcceptButton.PerformClick))
                 Else
+                    Dim text = top.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    If text IsNot Nothing Then Messages.Add(CStr(text.GetValue(top)))
                     top.Controls.OfType(Of Button)().First(Function(b) b.Text = CStr(a)).PerformClick()
                 End If
             End Sub
