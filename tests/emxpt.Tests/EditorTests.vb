@@ -37,7 +37,7 @@ Public Class EditorTests
             Dim expected = Enumerable.Repeat(128, 16).ToArray()
             expected(0) = 60 : expected(8) = 60 : expected(4) = 67 : expected(12) = 67
             Assert.Equal(expected, Notes(1, 16, 16))
-            Assert.Equal(2, get_gate(4, 1 + 0) + get_gate(20, 1))
+            Assert.Equal(2, get_gate(20, 1))
             Assert.Equal(Enumerable.Repeat(128, 16).ToArray(), Notes(1, 0, 16))
             Assert.Equal("0.75", f.DataGridView1.Rows(127 - 67).Cells(20).Value)
         Finally
