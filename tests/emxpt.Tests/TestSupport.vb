@@ -59,6 +59,9 @@ Friend Module TestSupport
 
     ''' <summary>A shown main form, as the program starts it.</summary>
     Friend Function NewMainForm() As Form1
+        ' The shared pattern state as the program starts with it.
+        gSynthPart = 0
+        byteData = New Byte(4805) {}
         Dim f As New Form1
         f.Show()
         Application.DoEvents()
