@@ -27,4 +27,22 @@ Public Class MainFormTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Job14_QuitAsksFirstAndKeepsTheFolders()
+        Dim f = NewMainForm()
+        Try
+            SaveFolder = "/tmp/patterns"
+            SMFFolder = "/tmp/songs"
+            Answer("No")
+            f.Button4.PerformClick()
+            Assert.True(f.Visible)
+            Answer("Yes")
+            f.Button4.PerformClick()
+            Assert.False(f.Visible)
+            Assert.Equal({"/tmp/patterns", "/tmp/songs"}, {Global.emxpt.My.Settings.InitialDataFolder, Global.emxpt.My.Settings.SMFFolder})
+        Finally
+            CloseMainForm(f)
+        End Try
+    End Sub
+
 End Class
