@@ -178,6 +178,7 @@ static const char *error_text(uint32_t err)
     case BADDEVICEID: return "no MIDI device with that id";
     case ALLOCATED: return "the MIDI device is already open";
     case INVALHANDLE: return "not an open MIDI handle";
+    case BADERRNUM: return "no text for that error number";
     case INVALPARAM: return "a parameter is not valid";
     case UNPREPARED: return "the header is not prepared";
     case STILLPLAYING: return "the header is still in use";

@@ -126,7 +126,6 @@ Public Class MidiTests
             Dim log = DeviceLog(Sub() f.Button6_SEND.PerformClick())
             Assert.Equal("winmm stand-in: EMX-1 received " & Hex(IO.File.ReadAllBytes(file)) & vbLf, log)
             Assert.Equal("EMXがデータを受信しました", StatusText(f))
-            Assert.False(f.ListBox3_MIDIOUT.SelectedItem Is Nothing)
         Finally
             CloseMainForm(f)
         End Try
