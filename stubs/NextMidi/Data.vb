@@ -102,7 +102,7 @@ Namespace NextMidi.Filing.Midi
                             .Tick = CInt(ev.AbsoluteTime), .Channel = ev.Channel - 1, .Note = CByte(noteOn.NoteNumber),
                             .Gate = If(noteOn.OffEvent Is Nothing, 0, noteOn.NoteLength)})
                     Else
-                        track.Add(New DataElement.MidiEvent With {.Tick = CInt(ev.AbsoluteTime), .Channel = Math.Max(ev.Channel - 1, 0)})
+                        track.Add(New DataElement.MidiEvent With {.Tick = CInt(ev.AbsoluteTime)})
                     End If
                 Next
                 result.Tracks.Add(track)

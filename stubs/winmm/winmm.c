@@ -48,8 +48,6 @@ static struct timespec in_t0;
 static MIDIHDR *in_queue[256];
 static int in_count;
 
-static void device_receive(const unsigned char *data, size_t len);
-
 static void notify(Port *p, void *h, uint32_t msg, uintptr_t p1, uintptr_t p2)
 {
     if (p->cb) p->cb(h, msg, p->instance, p1, p2);
@@ -80,11 +78,10 @@ static MIDIHDR *dequeue(void)
 }
 
 /* A message the device sends: it fills the first queued buffer, and the next only when one is too
- * short. An input linked by midiConnect passes it on to its output. */
+ * short. */
 static void device_send(const unsigned char *data, size_t len)
 {
     if (!in_port.open) return;
-    if (linked_out >= 0) device_receive(data, len);
     if (!in_started) return;
     size_t done = 0;
     while (done < len && in_count > 0) {
@@ -119,12 +116,10 @@ static void load_pattern(void)
 static void store_pattern(const unsigned char *msg, size_t len)
 {
     const char *path = getenv("EMX_STANDIN_PATTERN");
-    if (msg != pattern) { /* a thru link can hand the device its own memory back */
-        free(pattern);
-        pattern = malloc(len);
-        memcpy(pattern, msg, len);
-        pattern_len = len;
-    }
+    free(pattern);
+    pattern = malloc(len);
+    memcpy(pattern, msg, len);
+    pattern_len = len;
     FILE *f = path ? fopen(path, "wb") : NULL;
     if (f) { fwrite(msg, 1, len, f); fclose(f); }
 }
