@@ -385,14 +385,17 @@ Public Class Form1
 
     ''' <summary>
     ''' Marks a cell dark blue when its value is &amp;H80 or more, which is the range the clear
-    ''' buttons write.
+    ''' buttons write; any other cell, text included, gets the grid's own colours back.
     ''' </summary>
     Private Sub set_grid2_color_sub(ByVal x As Integer, ByVal y As Integer)
         Dim Mcell As DataGridViewCell
         Mcell = DataGridView2.Rows(y).Cells(x)
-        If Mcell.Value >= &H80 Then
+        If Val(Mcell.Value) >= &H80 Then
             Mcell.Style.BackColor = Color.DarkBlue
             Mcell.Style.ForeColor = Color.White
+        Else
+            Mcell.Style.BackColor = Color.Empty
+            Mcell.Style.ForeColor = Color.Empty
         End If
         Mcell = Nothing
     End Sub
@@ -727,6 +730,9 @@ Public Class Form1
             My.Settings.InitialDataFolder = SaveFolder
             My.Settings.SMFFolder = SMFFolder
 
+            ' Disposes the dialogs now; Mono's finalizer would dispose them at exit and throw.
+            My.Forms.Form2Editor = Nothing
+            My.Forms.Form3SMFREAD = Nothing
             If outport.IsOpen Then
                 outport.Close()
             End If
@@ -906,7 +912,7 @@ Public Class Form1
     Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         With DataGridView1
             Dim dGateTime As Double
-            dGateTime = .Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+            dGateTime = Val(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
             set_gatetime(dGateTime)
 
         End With
@@ -919,7 +925,7 @@ Public Class Form1
     Private Sub DataGridView1_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles DataGridView1.CellPainting
 
         If bPreparingForm Then Exit Sub
-        If e.RowIndex = -1 And e.ColumnIndex > 1 Then
+        If e.RowIndex = -1 And e.ColumnIndex >= 0 Then
 
             Dim brush As Drawing2D.LinearGradientBrush
             Dim color_start As Color
@@ -989,7 +995,7 @@ Public Class Form1
         With DataGridView1
             celX = .CurrentCellAddress.X
             celY = .CurrentCellAddress.Y
-            dGateTime = .Rows(celY).Cells(celX).Value
+            dGateTime = Val(.Rows(celY).Cells(celX).Value)
 
         End With
 

@@ -337,7 +337,7 @@ Public Class Form2Editor
 
                 changed_note = get_note(adr, gSynthPart) + direction
 
-                changed_adr = adr + (copyto - j) * 16
+                changed_adr = adr + (copyto - copyfrom) * 16
 
                 ' Empty steps (128), results outside notes 0 to 127, or outside the pattern, are
                 ' skipped, and the target step keeps its old data.

@@ -353,15 +353,6 @@ MMRESULT midiOutClose(void *h)
 
 MMRESULT midiOutReset(void *h) { return out_slot(h) < 0 ? INVALHANDLE : NOERROR; }
 
-MMRESULT midiOutShortMsg(void *h, uint32_t msg)
-{
-    if (out_slot(h) < 0) return INVALHANDLE;
-    unsigned char b[3] = { msg & 0xFF, (msg >> 8) & 0xFF, (msg >> 16) & 0xFF };
-    size_t n = b[0] >= 0xF8 || b[0] == 0xF6 ? 1 : (b[0] & 0xE0) == 0xC0 || b[0] == 0xF1 || b[0] == 0xF3 ? 2 : 3;
-    device_receive(b, n);
-    return NOERROR;
-}
-
 MMRESULT midiOutPrepareHeader(void *h, MIDIHDR *hdr, uint32_t cb)
 {
     if (out_slot(h) < 0) return INVALHANDLE;

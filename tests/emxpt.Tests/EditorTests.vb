@@ -147,18 +147,21 @@ Public Class EditorTests
             change_data(0, 4, 60, 1)
             change_data(1, 4, 120, 1)
             change_data(2, 4, 5, 1)
+            change_data(16, 4, 64, 1)
             Edit(f, Sub(d)
                         d.NumericUpDown1CopyFrom.Value = 0
-                        d.NumericUpDown2CopyLength.Value = 1
+                        d.NumericUpDown2CopyLength.Value = 2
                         d.NumericUpDown3CopyTo.Value = 0
                         d.Button4OctUp.PerformClick()
                     End Sub, "OK")
             Assert.Equal({72, 120, 17, 128}, Notes(1, 0, 4))
+            Assert.Equal(76, get_note(16, 1))
             Edit(f, Sub(d)
                         d.NumericUpDown1movehalfnote.Value = 24
                         d.Button2OctDown.PerformClick()
                     End Sub, "OK")
             Assert.Equal({48, 96, 17, 128}, Notes(1, 0, 4))
+            Assert.Equal(52, get_note(16, 1))
             Assert.Equal(4, get_gate(0, 1))
             Assert.Equal("1.25", f.DataGridView1.Rows(127 - 48).Cells(0).Value)
         Finally

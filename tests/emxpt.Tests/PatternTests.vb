@@ -219,4 +219,29 @@ Public Class PatternTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub CellsHoldingTextReadAsZeroAndRepaint()
+        Dim f = NewMainForm()
+        Try
+            InitPattern(f)
+            f.DataGridView1.Rows(5).Cells(120).Value = ""
+            f.DataGridView1.CurrentCell = f.DataGridView1.Rows(5).Cells(120)
+            CallPrivate(f, "DataGridView1_CellContentClick", f.DataGridView1, New DataGridViewCellEventArgs(120, 5))
+            Assert.Equal("0", f.TextBox3.Text)
+
+            f.DataGridView2.CurrentCell = f.DataGridView2.Rows(0).Cells(4)
+            f.TextBox6ope.Text = "abc"
+            f.DataGridView2.CurrentCell = f.DataGridView2.Rows(0).Cells(5)
+            f.TextBox6ope.Text = "40"
+            Assert.Equal(Color.Empty, f.DataGridView2.Rows(0).Cells(5).Style.BackColor)
+            f.DataGridView2.CurrentCell = f.DataGridView2.Rows(23).Cells(0)
+            Answer("OK")
+            f.Button7.PerformClick()
+            Assert.Equal(Color.Empty, f.DataGridView2.Rows(0).Cells(4).Style.BackColor)
+            Assert.Equal(Color.DarkBlue, f.DataGridView2.Rows(0).Cells(6).Style.BackColor)
+        Finally
+            CloseMainForm(f)
+        End Try
+    End Sub
+
 End Class
