@@ -449,11 +449,12 @@ Public Class Form1
             ope = byteData(addr + i * 130) * 256 _
                  + byteData(i * 130 + addr + 1)
             opeType(i) = ope
-            ' Only codes 3 to 501 get a name. Other rows keep the header they already had, which
-            ' is "n(emp)" after load.
+            ' Only codes 3 to 501 get a name. Other rows get "n(emp)", as after load.
             If (ope >= 3) And (ope <= 501) Then
                 DataGridView2.Rows(i).HeaderCell.Value = _
                 Trim(((i + 1).ToString())) + operationtable(ope)
+            Else
+                DataGridView2.Rows(i).HeaderCell.Value = ((i + 1).ToString) + "(emp)"
             End If
         Next
 
@@ -669,7 +670,7 @@ Public Class Form1
         ReDim byteData(ibyteDataLength - 1)
         byteBuffer = InitByte
 
-        For i = 0 To bytelength
+        For i = 0 To bytelength - 1
             byteBuffer(i) = bytereceive(i)
         Next
 
@@ -749,6 +750,7 @@ Public Class Form1
             For ii = 0 To 127
                 .Columns.Add(ii, ii)
                 .Columns(ii).Width = 8
+                .Columns(ii).SortMode = DataGridViewColumnSortMode.NotSortable
             Next ii
             For i = 0 To 127
                 .Rows.Add()
@@ -804,6 +806,7 @@ Public Class Form1
             For ii = 0 To 127
                 .Columns.Add(ii, ii)
                 .Columns(ii).Width = 8
+                .Columns(ii).SortMode = DataGridViewColumnSortMode.NotSortable
             Next ii
 
             For ii = 0 To 23
@@ -910,6 +913,7 @@ Public Class Form1
 
 
     Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
+        If e.RowIndex < 0 Or e.ColumnIndex < 0 Then Exit Sub
         With DataGridView1
             Dim dGateTime As Double
             dGateTime = Val(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
@@ -1185,7 +1189,7 @@ Public Class Form1
             TextBox6ope.Text = ""
             Exit Sub
         End If
-        If ComboBox1ope.Items.Count > opeType(e.RowIndex) Then Exit Sub
+        If ComboBox1ope.Items.Count <= opeType(e.RowIndex) Then Exit Sub
         ComboBox1ope.SelectedIndex = opeType(e.RowIndex)
 
     End Sub
@@ -1247,7 +1251,7 @@ Public Class Form1
         indexRow = DataGridView2.CurrentRow.Index
         TextBox6opepos.Text = DataGridView2.CurrentCell.ColumnIndex
         ' Setting SelectedIndex runs ComboBox1ope_SelectedIndexChanged, which writes the index
-        ' into this row's header bytes. For codes above 501 that writes 0.
+        ' into this row's header bytes. For codes above 501 it keeps the row's code.
         If opeType(indexRow) > 501 Then
             ComboBox1ope.SelectedIndex = 0
             TextBox6ope.Text = ""
@@ -1294,6 +1298,8 @@ Public Class Form1
         Dim iRowIndex As Integer
         Dim dataLower, dataUpper As Integer
         iRowIndex = DataGridView2.CurrentRow.Index
+        ' Entry 0 stands in for a code above 501, which has no entry of its own, so that code is kept.
+        If ComboBox1ope.SelectedIndex = 0 And opeType(iRowIndex) > 501 Then Exit Sub
         dataUpper = ComboBox1ope.SelectedIndex \ 256
         dataLower = ComboBox1ope.SelectedIndex Mod 256
 
@@ -1409,7 +1415,7 @@ Public Class Form1
 
             Next
         End If
-        extract_synth(s, False)
+        extract_synth(ListBox1.SelectedIndex, False)
     End Sub
 
     ''' <summary>
@@ -1554,13 +1560,15 @@ Public Class Form1
 
     ''' <summary>
     ''' Sends one status byte; &amp;HFA and &amp;HFC are the MIDI real-time Start and Stop messages.
-    ''' Each call makes a new port object from the selected item and closes it after sending.
+    ''' Each call closes the current port, makes a new port object from the selected item and closes
+    ''' it after sending.
     ''' </summary>
     Private Sub sendBytes(ByVal bytedata As Byte)
         Dim bytedat(1) As Byte
         Dim myString As String
 
         myString = ListBox3_MIDIOUT.SelectedItem.ToString
+        outport.Close()
         outport = New MidiOutPort(myString)
         If outport.IsOpen Then
         Else
@@ -1833,6 +1841,7 @@ Public Class Form1
         Dim myString As String
 
         myString = ListBox3_MIDIOUT.SelectedItem.ToString
+        outport.Close()
         outport = New MidiOutPort(myString)
         If outport.IsOpen Then
         Else
@@ -1912,11 +1921,11 @@ Public Class Form1
 
             Dim fnametmp As String
             fnametmp = Form3SMFREAD.psSMFFilename
-            ' Drops the 4-character extension and keeps the last 8 characters, so
-            ' "C:\songs\mysong01.mid" gives "MYSONG01".
-            fnametmp = fnametmp.Substring(0, fnametmp.Length - 4)
+            ' Takes the file name without its extension and keeps its last 8 characters, so
+            ' "C:\songs\mysong01.mid" gives "MYSONG01" and "C:\songs\tune.mid" gives "TUNE".
+            fnametmp = Path.GetFileNameWithoutExtension(fnametmp)
 
-            fnametmp = fnametmp.Substring(fnametmp.Length - 8, 8)
+            If fnametmp.Length > 8 Then fnametmp = fnametmp.Substring(fnametmp.Length - 8, 8)
             TextBox1.Text = fnametmp.ToUpper
             byteData(15) = Form3SMFREAD.pgBaseNote
 

@@ -264,7 +264,7 @@ Public Class Form2Editor
 
         copyrepeat = CheckBox1CopyRepeat.Checked
 
-        If MsgBox(copyfrom.ToString + " から " + copylength.ToString + "小節分を" + copyto.ToString + "小節目にコピーします。繰り返しは、" + copyto.ToString, MsgBoxStyle.OkCancel, "Copy") = MsgBoxResult.Cancel Then
+        If MsgBox(copyfrom.ToString + " から " + copylength.ToString + "小節分を" + copyto.ToString + "小節目にコピーします。繰り返しは、" + copyrepeat.ToString, MsgBoxStyle.OkCancel, "Copy") = MsgBoxResult.Cancel Then
             Exit Sub
         End If
 

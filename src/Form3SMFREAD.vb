@@ -195,6 +195,9 @@ Public Class Form3SMFREAD
         For count = 0 To 127
             counttrack = countnote(count)
             If counttrack > max Then
+                ' The old maximum becomes the second.
+                max2 = max
+                max2pos = maxpos
                 max = counttrack
                 maxpos = count
             End If
@@ -228,9 +231,9 @@ Public Class Form3SMFREAD
             Dim bakres As Integer
             bakres = pnResolution
             ' The new value stays in pnResolution for later imports and for the x2 button.
-            pnResolution = Integer.Parse(TextBox2_Resolution.Text)
+            Integer.TryParse(TextBox2_Resolution.Text, pnResolution)
             ' A resolution below 90 restores the old value and returns with the dialog still open
-            ' and nothing imported. Integer.Parse throws on text that is not a number.
+            ' and nothing imported. Text that is not a number reads as 0, so it is restored too.
             If pnResolution < 90 Then
                 pnResolution = bakres
                 TextBox2_Resolution.Text = pnResolution.ToString()

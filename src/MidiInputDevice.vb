@@ -49,11 +49,16 @@ Public Class MidiInputDevice
 #Region "Device methods"
 
     ''' <summary>
-    ''' Start and Stop do nothing until MIM_OPEN has set Connected.
+    ''' Start and Stop do nothing until MIM_OPEN has set Connected. Start queues the header again
+    ''' when a Reset has handed it back.
     ''' </summary>
     Public Sub Start()
         'Start recording (input)
-        If Connected Then ResultCheck(DeviceHandle.StartRec)
+        If Connected Then
+            If HeaderReturned Then ResultCheck(DeviceHandle.AddBuffer(DeviceHeader.HeaderPointer))
+            HeaderReturned = False
+            ResultCheck(DeviceHandle.StartRec)
+        End If
     End Sub
 
     Public Sub [Stop]()
@@ -72,6 +77,7 @@ Public Class MidiInputDevice
             BypassAddBuffer = True
             ResultCheck(DeviceHandle.InReset)
             BypassAddBuffer = False
+            HeaderReturned = True
         End If
     End Sub
 
@@ -290,6 +296,7 @@ Public Class MidiInputDevice
     Private Caps As MIDIINCAPS
     Private _Connected As Boolean
     Private BypassAddBuffer As Boolean
+    Private HeaderReturned As Boolean
     Private _MidiClockEnabled As Boolean
 
     ''' <summary>

@@ -11,7 +11,7 @@ Public NotInheritable Class SystemMsgReceivedEventArgs
     ''' </summary>
     Public Sub New(value1 As Integer, value2 As Integer)
 
-        ' value1 is the whole packed message, and Msg casts it to SystemStatus without masking.
+        ' value1 is the whole packed message, and Msg takes its status byte, the low byte.
         ' value2 is the timestamp.
         _Msg = value1
         _Ts = value2
@@ -23,7 +23,7 @@ Public NotInheritable Class SystemMsgReceivedEventArgs
     ''' </summary>
     Public ReadOnly Property Msg As SystemStatus Implements ISystemMsg.Msg
         Get
-            Return DirectCast(_Msg, SystemStatus)
+            Return DirectCast(_Msg And &HFF, SystemStatus)
         End Get
     End Property
 

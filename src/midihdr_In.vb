@@ -15,7 +15,7 @@ Friend NotInheritable Class midihdr_In
         Unprepare = unprepareProc
         Dim length As Integer = BufferSize * BufferCount
         DataBuffer = Marshal.AllocHGlobal(length)
-        Dim hdr As New MIDIHDR With {.lpData = DataBuffer, .BufferLength = length, .dwReserved = New IntPtr(3) {}}
+        Dim hdr As New MIDIHDR With {.lpData = DataBuffer, .BufferLength = length, .dwReserved = New IntPtr(7) {}}
         _HeaderPointer = Marshal.AllocHGlobal(HeaderSize)
         Marshal.StructureToPtr(hdr, _HeaderPointer, False)
     End Sub

@@ -17,10 +17,10 @@ Friend Structure MIDIHDR
     Public reserved As IntPtr ' (DWORD_PTR)
     Public Offset As Integer
     ''' <summary>
-    ''' The marshaler needs exactly four elements here, or the structure size no longer matches.
+    ''' The marshaler needs exactly eight elements here, or the structure size no longer matches.
     ''' </summary>
-    <MarshalAs(UnmanagedType.ByValArray, SizeConst:=4)>
-    Public dwReserved() As IntPtr 'DWORD_PTR dwReserved[4];
+    <MarshalAs(UnmanagedType.ByValArray, SizeConst:=8)>
+    Public dwReserved() As IntPtr 'DWORD_PTR dwReserved[8];
 End Structure
 
 ''' <summary>

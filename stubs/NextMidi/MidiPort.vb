@@ -144,7 +144,7 @@ Namespace NextMidi
             Public lpNext As IntPtr
             Public reserved As IntPtr
             Public dwOffset As Integer
-            <MarshalAs(UnmanagedType.ByValArray, SizeConst:=4)>
+            <MarshalAs(UnmanagedType.ByValArray, SizeConst:=8)>
             Public dwReserved As IntPtr()
         End Structure
 

@@ -20,7 +20,7 @@ typedef struct MIDIHDR {
     struct MIDIHDR *lpNext;
     uintptr_t reserved;
     uint32_t dwOffset;
-    uintptr_t dwReserved[4];
+    uintptr_t dwReserved[8];
 } MIDIHDR;
 
 typedef struct { uint16_t wMid, wPid; uint32_t vDriverVersion; char szPname[32]; uint32_t dwSupport; } MIDIINCAPSA;
@@ -37,7 +37,7 @@ enum { MHDR_DONE = 1, MHDR_PREPARED = 2, MHDR_INQUEUE = 4 };
 #define CALLBACK_FUNCTION 0x30000u
 #define IN_HANDLE ((void *)0x1000)
 #define OUT_BASE 0x2000
-#define MAX_OUT 64
+#define MAX_OUT 1 /* the device's output opens once at a time, as a MIDI interface driver allows */
 #define DEVICE_NAME "EMX-1"
 
 typedef struct { int open; MIDICALLBACK cb; uintptr_t instance; } Port;

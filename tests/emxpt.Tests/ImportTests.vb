@@ -126,6 +126,21 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub AShortNameIsTakenWholeAndALowerSecondNoteSetsTheScale()
+        Dim file = WriteSmf("low.mid", 480, {}, {New N(0, 55, 240), New N(480, 55, 240), New N(960, 60, 240), New N(1440, 60, 240), New N(1920, 60, 240), New N(2400, 60, 240)})
+        Dim f = NewMainForm()
+        Try
+            InitPattern(f)
+            Import(f, file, Sub(d) d.Button1_Imports.PerformClick(), "OK")
+            Assert.Equal("LOW", f.TextBox1.Text)
+            Assert.Equal({60, 55}, {Dialog().pgBaseNote, Dialog().pg2ndNote})
+            Assert.Equal(20, f.ComboBox3scale.SelectedIndex)
+        Finally
+            CloseMainForm(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheHighestNoteWinsAStep()
         Dim file = WriteSmf("chordsxx.mid", 480, {New N(0, 64, 120), New N(0, 67, 120), New N(0, 60, 120)})
         Dim f = NewMainForm()
@@ -150,8 +165,12 @@ Public Class ImportTests
                                 d.Button1_Imports.PerformClick()
                                 Assert.True(d.Visible)
                                 Assert.Equal("480", d.TextBox2_Resolution.Text)
+                                d.TextBox2_Resolution.Text = ""
+                                d.Button1_Imports.PerformClick()
+                                Assert.True(d.Visible)
+                                Assert.Equal("480", d.TextBox2_Resolution.Text)
                                 d.Button1.PerformClick()
-                            End Sub, "OK", "OK")
+                            End Sub, "OK", "OK", "OK")
             Assert.Equal(128, get_note(0, 0))
         Finally
             CloseMainForm(f)

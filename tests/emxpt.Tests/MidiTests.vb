@@ -133,7 +133,7 @@ Public Class MidiTests
 
     <Fact>
     Public Sub Job13_StartStopAndClockReachTheDeviceAfterConfirming()
-        Dim f = NewMainForm()
+        Dim f = Connected()
         Try
             InitPattern(f)
             Dim log = DeviceLog(Sub()
@@ -212,6 +212,8 @@ Public Class MidiTests
             input.Open(0)
             Assert.True(input.Connected)
             input.Start()
+            input.Reset()
+            input.Start()
             Dim port As New MidiOutPort("EMX-1")
             port.Open()
             port.Send(New NextMidi.DataElement.ExclusiveEvent(New Byte() {&HF0, &H7E, &H7F, &H6, &H1, &HF7}))
@@ -222,19 +224,22 @@ Public Class MidiTests
             callback(&H2000E0)
             callback(&HF8)
             callback(&HFA)
+            callback(&H1002F2)
             input.MidiClockEnabled = True
             callback(&HF8)
         End Using
         Assert.Equal({"error BadDeviceId no MIDI device with that id",
                       "long F0 7E 00 06 02 42 69 00 00 00 04 00 01 00 F7",
                       "short NoteOn CH4 60 64", "short PitchBend CH1 0 32",
-                      "system TimingClock", "system Start", "clock"}, received)
+                      "system TimingClock", "system Start", "system SongPositionPointer", "clock"}, received)
     End Sub
 
     <Fact>
     Public Sub ExclusiveReceiveMatchesRepliesAndCollectsDumps()
         Dim f = NewMainForm()
         Try
+            InitPattern(f)
+            Dim initial = byteData.ToArray()
             Dim receive = Sub(bytes As Byte()) f.MidiExclusiveReceive(Nothing, New LongMsgReceivedEventArgs(bytes, 0))
             receive({&HF0, &H42, &H30, &H69, &H21, &HF7})
             Assert.Equal(Color.Green, f.Button6_ConnectIndicator.BackColor)
@@ -249,6 +254,15 @@ Public Class MidiTests
             receive(InitByte.Take(5499).ToArray())
             Assert.Equal(Color.Red, f.Button6_Initializer.BackColor)
             Assert.Equal(5499, CInt(GetField(f, "bytelength")))
+
+            ' A shorter dump after a longer one keeps InitByte's bytes past its end.
+            Dim changed = InitByte
+            changed(5000) = CByte(changed(5000) Xor 1)
+            receive(changed.Take(5499).ToArray())
+            receive(InitByte.Take(5000).ToArray())
+            Answer("OK", "No")
+            f.Button6_Initializer.PerformClick()
+            Assert.Equal(initial, byteData)
         Finally
             CloseMainForm(f)
         End Try

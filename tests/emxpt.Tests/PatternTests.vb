@@ -220,6 +220,27 @@ Public Class PatternTests
     End Sub
 
     <Fact>
+    Public Sub HeaderClicksNeitherThrowNorSortTheRows()
+        Dim f = NewMainForm()
+        Try
+            InitPattern(f)
+            Dim headers = Function(g As DataGridView) g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.HeaderCell.Value).ToList()
+            Dim notes = headers(f.DataGridView1)
+            Dim motions = headers(f.DataGridView2)
+            For Each g In {f.DataGridView1, f.DataGridView2}
+                CallPrivate(g, "OnColumnHeaderMouseClick", New DataGridViewCellMouseEventArgs(5, -1, 2, 2, New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0)))
+            Next
+            ' .NET's grid raises CellClick for header clicks with index -1; Mono's does not.
+            CallPrivate(f, "DataGridView1_CellContentClick", f.DataGridView1, New DataGridViewCellEventArgs(5, -1))
+            CallPrivate(f, "DataGridView1_CellContentClick", f.DataGridView1, New DataGridViewCellEventArgs(-1, 3))
+            Assert.Equal(notes, headers(f.DataGridView1))
+            Assert.Equal(motions, headers(f.DataGridView2))
+        Finally
+            CloseMainForm(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CellsHoldingTextReadAsZeroAndRepaint()
         Dim f = NewMainForm()
         Try

@@ -68,8 +68,9 @@ Friend Module TestSupport
         Return f
     End Function
 
-    ''' <summary>Disposes the form and the MIDI input it opened.</summary>
+    ''' <summary>Disposes the form and the MIDI input it opened, and closes its output port.</summary>
     Friend Sub CloseMainForm(f As Form1)
+        CType(GetField(f, "outport"), NextMidi.MidiPort.Output.MidiOutPort)?.Close()
         Dim input = CType(GetField(f, "midiinputs"), MidiInputDevice)
         If input IsNot Nothing Then input.Dispose()
         f.Dispose()
