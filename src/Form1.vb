@@ -1298,7 +1298,8 @@ Public Class Form1
         Dim iRowIndex As Integer
         Dim dataLower, dataUpper As Integer
         iRowIndex = DataGridView2.CurrentRow.Index
-        ' Entry 0 stands in for a code above 501, which has no entry of its own, so that code is kept.
+        ' Entry 0 stands in for a code above 501, which has no entry of its own, so that code is
+        ' kept.
         If ComboBox1ope.SelectedIndex = 0 And opeType(iRowIndex) > 501 Then Exit Sub
         dataUpper = ComboBox1ope.SelectedIndex \ 256
         dataLower = ComboBox1ope.SelectedIndex Mod 256
