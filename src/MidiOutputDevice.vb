@@ -6,7 +6,7 @@ Imports System.Runtime.InteropServices
 Public Class MidiOutputDevice
     Implements IDisposable
 
-    Private ReadOnly DeviceHandle As New HMIIDIOUT
+    Private ReadOnly DeviceHandle As New HMIDIOUT
     ' Held so the delegate stays alive while winmm may still call it.
     Private ReadOnly MidiOutProc As DeviceCallbackProc
     Private _Connected As Boolean

@@ -3,7 +3,7 @@ Imports Microsoft.Win32.SafeHandles
 ''' <summary>
 ''' Represents a Midi output device handle.
 ''' </summary>
-Friend NotInheritable Class HMIIDIOUT
+Friend NotInheritable Class HMIDIOUT
 
     Inherits CriticalHandleZeroOrMinusOneIsInvalid
 
