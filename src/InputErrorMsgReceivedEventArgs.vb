@@ -26,7 +26,7 @@ Public NotInheritable Class InputErrorMsgReceivedEventArgs
         Get
             ' The text is looked up on each read. If winmm has no text for the code, the number
             ' itself is returned as a string.
-            Dim msg As String = g01.GetInputErrorString(_Code)
+            Dim msg As String = MidiHelpers.GetInputErrorString(_Code)
             Return msg
         End Get
     End Property

@@ -93,7 +93,7 @@ Public Class MidiInputDevice
             Dim ret As MMRESULT = DeviceHandle.InputOpen(devId, MidiInProc)
             If CInt(ret) = MMRESULT_NOERROR Then
                 ' Caps is read through the open handle.
-                Caps = g01.GetInDevCaps(Handle)
+                Caps = MidiHelpers.GetInDevCaps(Handle)
                 'Add buffer to input device
                 InitializeBuffer()
             Else
@@ -115,7 +115,7 @@ Public Class MidiInputDevice
             ' after each return.
             ResultCheck(DeviceHandle.AddBuffer(DeviceHeader.HeaderPointer))
         Else
-            Throw New ArgumentException(g01.GetInputErrorString(ret))
+            Throw New ArgumentException(MidiHelpers.GetInputErrorString(ret))
         End If
     End Sub
 

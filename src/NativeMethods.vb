@@ -97,8 +97,8 @@ Friend NotInheritable Class NativeMethods
     End Function
 
     ''' <summary>
-    ''' The first argument is either a device index cast to IntPtr or an open handle; g01 passes
-    ''' both forms.
+    ''' The first argument is either a device index cast to IntPtr or an open handle; MidiHelpers
+    ''' passes both forms.
     ''' </summary>
     <DllImport(WinMM, EntryPoint:="midiInGetDevCaps", CharSet:=CharSet.Auto)>
     Friend Shared Function midiInGetDevCaps(handle As IntPtr, <MarshalAs(UnmanagedType.Struct), Out> ByRef lpmic As MIDIINCAPS, cbmic As Integer) As UInteger

@@ -1,4 +1,4 @@
-Public Module gg
+Public Module MidiConstants
 
     Private Const HexChars As String = "0123456789ABCDEF"
 
@@ -7,7 +7,7 @@ Public Module gg
     Public Const BufferCount As Integer = 64
     Public Const MaxErrorLength As Integer = 256
     ''' <summary>
-    ''' NoDevice is what the device-id lookups in g01 return when no id can be obtained.
+    ''' NoDevice is what the device-id lookups in MidiHelpers return when no id can be obtained.
     ''' </summary>
     Public Const NoDevice As Integer = -1
     Public Const NoError As Integer = 0

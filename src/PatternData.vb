@@ -2,7 +2,7 @@
 ''' The pattern shared by Form1, Form2Editor and Form3SMFREAD, the name tables they show, and the
 ''' step layout of the synth parts.
 ''' </summary>
-Public Module g02
+Public Module PatternData
 
     ''' <summary>
     ''' The unpacked pattern, 4806 data bytes. It starts allocated because the list and combo
@@ -67,7 +67,7 @@ Public Module g02
     End Property
 
     Private Function ReadInitDump() As Byte()
-        Using s As IO.Stream = GetType(g02).Assembly.GetManifestResourceStream("emxpt.InitByte.syx"),
+        Using s As IO.Stream = GetType(PatternData).Assembly.GetManifestResourceStream("emxpt.InitByte.syx"),
               m As New IO.MemoryStream
             s.CopyTo(m)
             Return m.ToArray()

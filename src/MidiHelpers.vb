@@ -6,7 +6,7 @@ Imports System.Runtime.InteropServices
 ''' Shared helpers for enumerating devices, linking an input to an output, turning error codes into
 ''' text, and parsing hex strings.
 ''' </summary>
-Public Module g01
+Public Module MidiHelpers
 
 #Region "Constants"
 
