@@ -30,7 +30,7 @@ Public Class Form1
     ''' <summary>
     ''' Once True, received dumps are unpacked without asking.
     ''' </summary>
-    Dim bEveryTimeQquery As Boolean = False
+    Dim bUnpackWithoutQuery As Boolean = False
     Dim indicator_color_save As Color
 
     Private Sub scaleInfo_prepare()
@@ -912,7 +912,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
+    Private Sub DataGridView1_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         If e.RowIndex < 0 Or e.ColumnIndex < 0 Then Exit Sub
         With DataGridView1
             Dim dGateTime As Double
@@ -1075,21 +1075,21 @@ Public Class Form1
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
         Dim ichangedata As Integer
         Dim iGateTime As Integer
-        Dim irowIndex As Integer
+        Dim iNote As Integer
 
-        Dim castX As Integer
+        Dim iColumnIndex As Integer
 
-        Dim selecteduser As Integer
+        Dim iSynthPart As Integer
 
         iGateTime = ListBox2.SelectedIndex
         ' Row 0 is note 127.
-        irowIndex = 127 - DataGridView1.CurrentCell.RowIndex
-        castX = DataGridView1.CurrentCell.ColumnIndex
+        iNote = 127 - DataGridView1.CurrentCell.RowIndex
+        iColumnIndex = DataGridView1.CurrentCell.ColumnIndex
 
-        selecteduser = ListBox1.SelectedIndex
-        change_data(castX, iGateTime, irowIndex, selecteduser)
+        iSynthPart = ListBox1.SelectedIndex
+        change_data(iColumnIndex, iGateTime, iNote, iSynthPart)
 
-        extract_synth(selecteduser, False)
+        extract_synth(iSynthPart, False)
 
     End Sub
 
@@ -1148,7 +1148,7 @@ Public Class Form1
         byteData(&H102 + iSynth * &H114) = iWave
     End Sub
 
-    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1wave.SelectedIndexChanged
+    Private Sub ComboBox1wave_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1wave.SelectedIndexChanged
         change_pcmwave(ListBox1.SelectedIndex, ComboBox1wave.SelectedIndex)
     End Sub
 
@@ -1362,10 +1362,10 @@ Public Class Form1
     ''' Choosing a gate writes it at the current cell right away, the same as Button3_Click.
     ''' </summary>
     Private Sub ListBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox2.SelectedIndexChanged
-        Dim iRowIndex As Integer
-        iRowIndex = 127 - DataGridView1.CurrentRow.Index
+        Dim iNote As Integer
+        iNote = 127 - DataGridView1.CurrentRow.Index
         change_data(DataGridView1.CurrentCell.ColumnIndex, _
-            ListBox2.SelectedIndex, iRowIndex, ListBox1.SelectedIndex)
+            ListBox2.SelectedIndex, iNote, ListBox1.SelectedIndex)
         extract_synth(ListBox1.SelectedIndex, False)
     End Sub
 
@@ -1588,7 +1588,7 @@ Public Class Form1
         outport.Close()
     End Sub
 
-    Private Sub Button6_StopStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6_Start.Click
+    Private Sub Button6_Start_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6_Start.Click
         If MsgBoxResult.Cancel = MsgBox("停止・再生のMIDIメッセージを送りますが、正しく動作しない可能性があります。実行しますか？", MsgBoxStyle.OkCancel, "?") Then
             Exit Sub
         End If
@@ -2095,7 +2095,7 @@ Public Class Form1
     ''' </summary>
     Private Sub Button6_Initializer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6_Initializer.Click
         If bytereceived Then
-            If bEveryTimeQquery = False Then
+            If bUnpackWithoutQuery = False Then
                 If MsgBoxResult.Cancel = MsgBox("EMX受信データを展開してもいいですか？", MsgBoxStyle.OkCancel) Then
                     Exit Sub
                 End If
@@ -2104,9 +2104,9 @@ Public Class Form1
             rec_2_data()
 
 
-            If bEveryTimeQquery = False Then
+            If bUnpackWithoutQuery = False Then
                 If MsgBoxResult.Yes = MsgBox("次回からは確認なしで展開してもいいですか？", MsgBoxStyle.YesNo) Then
-                    bEveryTimeQquery = True
+                    bUnpackWithoutQuery = True
                 End If
             End If
 
@@ -2185,72 +2185,72 @@ Public Class Form1
     ''' spaces. Status replies only change the indicator and ReceivingMessage. Anything else is
     ''' appended to bytereceive as part of a dump.
     ''' </summary>
-    Sub MidiExclusiveReceive(ByVal sender As System.Object, ByVal hoge As LongMsgReceivedEventArgs)
+    Sub MidiExclusiveReceive(ByVal sender As System.Object, ByVal e As LongMsgReceivedEventArgs)
         Dim bHasFinished As Boolean = False
-        Dim bIndicatorOrMimicMode As Boolean = False
+        Dim bIsStatusReply As Boolean = False
         Dim imidx As Integer
-        Dim iwhile As Integer
+        Dim iBufferIndex As Integer
         Dim i As Integer
         ReceivingHasError = False
         imidx = 0
 
         ' Any message containing F7 restarts the write position at 0.
-        If InStr(1, hoge.Message, "F7") > 0 Then
+        If InStr(1, e.Message, "F7") > 0 Then
             incounter = 0
             bHasFinished = True
         End If
         ' This is the universal identity reply to the request sent by Button6_Connect_Click.
-        If InStr(1, hoge.Message, "F0 7E 00 06 02 42 69 00 00 00 04 00 01 00 F7") > 0 Then
+        If InStr(1, e.Message, "F0 7E 00 06 02 42 69 00 00 00 04 00 01 00 F7") > 0 Then
             Button6_ConnectIndicator.BackColor = Color.GreenYellow
             ReceivingMessage = "接続完了"
-            bIndicatorOrMimicMode = True
+            bIsStatusReply = True
         End If
 
         ' Only the first hex digit of the fifth byte is compared, so this matches 40 to 4F. It
         ' marks the start of a dump, so writing restarts at 0.
-        If InStr(1, hoge.Message, "F0 42 30 69 4") > 0 Then
+        If InStr(1, e.Message, "F0 42 30 69 4") > 0 Then
             Button6_ConnectIndicator.BackColor = Color.Azure
             ReceivingMessage = "EMXがデータを送信開始しました"
             incounter = 0
-            bIndicatorOrMimicMode = False
+            bIsStatusReply = False
         End If
 
-        If InStr(1, hoge.Message, "F0 42 30 69 23 F7") > 0 Then
+        If InStr(1, e.Message, "F0 42 30 69 23 F7") > 0 Then
             Button6_ConnectIndicator.BackColor = Color.Blue
             ReceivingMessage = "EMXがデータを受信しました"
-            bIndicatorOrMimicMode = True
+            bIsStatusReply = True
         End If
 
-        If InStr(1, hoge.Message, "F0 42 30 69 21 F7") > 0 Then
+        If InStr(1, e.Message, "F0 42 30 69 21 F7") > 0 Then
             Button6_ConnectIndicator.BackColor = Color.Green
             ReceivingMessage = "EMXがデータを送信しました"
-            bIndicatorOrMimicMode = True
+            bIsStatusReply = True
         End If
 
-        If InStr(1, hoge.Message, "F0 42 30 69 22 F7") > 0 Then
+        If InStr(1, e.Message, "F0 42 30 69 22 F7") > 0 Then
             Button6_ConnectIndicator.BackColor = Color.Red
             ReceivingMessage = "EMXがデータを送信するのに失敗しました"
             ReceivingHasError = True
-            bIndicatorOrMimicMode = True
+            bIsStatusReply = True
         End If
 
-        If InStr(1, hoge.Message, "F0 42 30 69 24 F7") > 0 Then
+        If InStr(1, e.Message, "F0 42 30 69 24 F7") > 0 Then
             Button6_ConnectIndicator.BackColor = Color.Red
             ReceivingMessage = "EMXがデータを受信するのに失敗しました"
             ReceivingHasError = True
-            bIndicatorOrMimicMode = True
+            bIsStatusReply = True
         End If
 
         ' Status messages stop here, so they are never stored as dump data.
-        If bIndicatorOrMimicMode Then Exit Sub
+        If bIsStatusReply Then Exit Sub
 
-        iwhile = 0
+        iBufferIndex = 0
         ' Appends at incounter; bytereceive has 1,000,000 slots.
-        For i = incounter To incounter + hoge.Buffer.LongCount() - 1
-            bytereceive(i) = hoge.Buffer(iwhile)
-            iwhile = iwhile + 1
+        For i = incounter To incounter + e.Buffer.LongCount() - 1
+            bytereceive(i) = e.Buffer(iBufferIndex)
+            iBufferIndex = iBufferIndex + 1
         Next
-        incounter = incounter + hoge.Buffer.LongCount()
+        incounter = incounter + e.Buffer.LongCount()
         bytelength = incounter
         ' More than &HFFF (4095) bytes counts as a finished dump. The init button turns red, and
         ' Button6_Initializer_Click will then unpack it.

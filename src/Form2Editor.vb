@@ -84,7 +84,7 @@ Public Class Form2Editor
         pbCanceled = True
         Me.Close()
     End Sub
-    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1alternatenote.SelectedIndexChanged
+    Private Sub ComboBox1alternatenote_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1alternatenote.SelectedIndexChanged
 
     End Sub
     Private Sub Button1make_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1make.Click

@@ -316,13 +316,13 @@ Public Class Form3SMFREAD
     End Sub
 
     Private Sub Button2_ResoTwice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2_ResoTwice.Click
-        Dim nrese As Integer
-        nrese = pnResolution * 2
+        Dim doubled As Integer
+        doubled = pnResolution * 2
 
         ' This toggles between the current resolution and its double. Any other text is reset to
         ' the current resolution.
         If Integer.Parse(TextBox2_Resolution.Text) = pnResolution Then
-            TextBox2_Resolution.Text = CStr(nrese)
+            TextBox2_Resolution.Text = CStr(doubled)
         Else
             TextBox2_Resolution.Text = pnResolution.ToString()
         End If

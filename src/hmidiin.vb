@@ -41,9 +41,9 @@ Friend NotInheritable Class HMIDIIN
         ' again.
         Dim ret As UInteger
         'Get the pointer to the callback proc
-        Dim DeviceCallbackProc As IntPtr = Marshal.GetFunctionPointerForDelegate(inProc)
+        Dim callbackPointer As IntPtr = Marshal.GetFunctionPointerForDelegate(inProc)
         'Open Handle and assign MME in Device 
-        ret = NativeMethods.midiInOpen(handle, devId, DeviceCallbackProc,
+        ret = NativeMethods.midiInOpen(handle, devId, callbackPointer,
                                        New IntPtr(devId), CallbackOptions.Function)
 
         ' Record result of this function...

@@ -231,8 +231,8 @@ Public Class PatternTests
                 CallPrivate(g, "OnColumnHeaderMouseClick", New DataGridViewCellMouseEventArgs(5, -1, 2, 2, New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0)))
             Next
             ' .NET's grid raises CellClick for header clicks with index -1; Mono's does not.
-            CallPrivate(f, "DataGridView1_CellContentClick", f.DataGridView1, New DataGridViewCellEventArgs(5, -1))
-            CallPrivate(f, "DataGridView1_CellContentClick", f.DataGridView1, New DataGridViewCellEventArgs(-1, 3))
+            CallPrivate(f, "DataGridView1_CellClick", f.DataGridView1, New DataGridViewCellEventArgs(5, -1))
+            CallPrivate(f, "DataGridView1_CellClick", f.DataGridView1, New DataGridViewCellEventArgs(-1, 3))
             Assert.Equal(notes, headers(f.DataGridView1))
             Assert.Equal(motions, headers(f.DataGridView2))
         Finally
@@ -247,7 +247,7 @@ Public Class PatternTests
             InitPattern(f)
             f.DataGridView1.Rows(5).Cells(120).Value = ""
             f.DataGridView1.CurrentCell = f.DataGridView1.Rows(5).Cells(120)
-            CallPrivate(f, "DataGridView1_CellContentClick", f.DataGridView1, New DataGridViewCellEventArgs(120, 5))
+            CallPrivate(f, "DataGridView1_CellClick", f.DataGridView1, New DataGridViewCellEventArgs(120, 5))
             Assert.Equal("0", f.TextBox3.Text)
 
             f.DataGridView2.CurrentCell = f.DataGridView2.Rows(0).Cells(4)
