@@ -280,13 +280,6 @@ Public Class Form1
     ''' </summary>
     Private Sub operationtable_prepare()
         Dim i As Integer
-        Dim sysexheader(4) As Byte
-
-        sysexheader(0) = &HF0
-        sysexheader(1) = &H42
-        sysexheader(2) = &H30
-        sysexheader(3) = &H69
-        sysexheader(4) = &H40
 
         Dim OSCTable() As String = _
                         {"OSC Edit1", "OSC Edit2", "Glide", "Filter Type", "Filter CutOff", "Filter Resonance", "Filter EG Int", "Filter Drive", "Level", "Pan", "EG Time", "Amp EG", "Roll", "(Nothing)", "Effect Send", "Effect Select", "Modulation Type", "Modulation Depth", "Modulation Speed", "Modulation Destination", "Modulation BPM Sync", "Motion Seq Type"}
@@ -356,25 +349,15 @@ Public Class Form1
     ''' block, then colours the grid.
     ''' </summary>
     Private Sub extract_motionseq_chord()
-        Dim bData(5) As Boolean
         Dim MSbaseAddr As Integer
-        Dim MScode As Integer
         Dim MSnumber As Integer
 
         MSbaseAddr = 0
         MSnumber = 0
-        For i = 0 To 4
-            If byteData(258 + i * 276 + 2) = 3 Then
-                bData(i) = True
-            Else
-                bData(i) = False
-            End If
-        Next
 
         ' 1686 to 4676 in steps of 130 gives 24 blocks. The steps sit 2 bytes past each block
         ' start, after the operation code.
         For MSbaseAddr = 1686 To 4676 Step 130
-            MScode = byteData(MSbaseAddr) * 256 + byteData(MSbaseAddr)
             For i = 0 To 127
                 DataGridView2.Rows(MSnumber).Cells(i).Value = byteData(MSbaseAddr + i + 2)
             Next
@@ -397,7 +380,6 @@ Public Class Form1
             Mcell.Style.BackColor = Color.Empty
             Mcell.Style.ForeColor = Color.Empty
         End If
-        Mcell = Nothing
     End Sub
 
     ''' <summary>
@@ -428,8 +410,7 @@ Public Class Form1
     Private Sub extract_data()
         extract_data_title()
 
-        Dim iTmp As Integer = ListBox1.SelectedIndex
-        extract_synth(iTmp, True)
+        extract_synth(ListBox1.SelectedIndex, True)
         extract_motion_parameters()
         extract_motionseq_chord()
     End Sub
@@ -689,12 +670,6 @@ Public Class Form1
     ''' </summary>
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim outHandle As FileStream
-        Dim SysExHdr(4) As Byte
-        SysExHdr(0) = &HF0
-        SysExHdr(1) = &H42
-        SysExHdr(2) = &H30
-        SysExHdr(3) = &H69
-        SysExHdr(4) = &H40
 
         SaveFileDialog1.FileName = "emx.syx"
         SaveFileDialog1.InitialDirectory = SaveFolder
@@ -986,7 +961,6 @@ Public Class Form1
     Private Sub DataGridView1_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles DataGridView1.CurrentCellChanged
 
-        Dim i As Integer
         Dim bar As Integer
         Dim beat As Integer
         Dim tick As Integer
@@ -1024,16 +998,12 @@ Public Class Form1
     ''' </summary>
     Private Sub encode_text01()
 
-        Dim strTmp(8) As Byte
         Dim i As Integer
         Dim strbytedata() As Byte
-        Dim enc As System.Text.Encoding = _
-            System.Text.Encoding.GetEncoding(932)
         ' PadRight(8) guarantees the 8 characters GetBytes asks for, and TextBox1's MaxLength
         ' keeps the text to at most 8. Only the first 8 encoded bytes are stored, so the bytes of
         ' a double-byte character that fall past them are dropped.
         strbytedata = System.Text.Encoding.GetEncoding(932).GetBytes(TextBox1.Text.PadRight(8), 0, 8)
-        byteData(0) = strbytedata(0)
         For i = 0 To 7
             byteData(i) = strbytedata(i)
 
@@ -1061,11 +1031,6 @@ Public Class Form1
     End Sub
 
     Private Sub DataGridView1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView1.MouseMove
-        Dim dgv As DataGridView = _
-        CType(sender, DataGridView)
-        Dim hti As DataGridView.HitTestInfo = _
-        dgv.HitTest(e.X, e.Y)
-
     End Sub
 
     ''' <summary>
@@ -1073,7 +1038,6 @@ Public Class Form1
     ''' part, then redraws that part.
     ''' </summary>
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
-        Dim ichangedata As Integer
         Dim iGateTime As Integer
         Dim iNote As Integer
 
@@ -1134,8 +1098,8 @@ Public Class Form1
             End If
         Next
         If bSelectSound Then
-            ComboBox1wave.SelectedIndex = byteData(&H102 + iPart * &H114)
-            ComboBox2osc.SelectedIndex = byteData(&H102 + iPart * &H114 + 2)
+            ComboBox1wave.SelectedIndex = byteData(PartBase + iPart * PartSize)
+            ComboBox2osc.SelectedIndex = byteData(PartBase + iPart * PartSize + 2)
         End If
         DataGridView1.Refresh()
     End Sub
@@ -1145,7 +1109,7 @@ Public Class Form1
     ''' wave number is the block's first byte. Part 0 is at 258 and part 4 is at 1362.
     ''' </summary>
     Private Sub change_pcmwave(ByVal iSynth As Integer, ByVal iWave As Integer)
-        byteData(&H102 + iSynth * &H114) = iWave
+        byteData(PartBase + iSynth * PartSize) = iWave
     End Sub
 
     Private Sub ComboBox1wave_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1wave.SelectedIndexChanged
@@ -1156,7 +1120,7 @@ Public Class Form1
     ''' The oscillator type is the third byte of the same part block, so it is at 260 for part 0.
     ''' </summary>
     Private Sub change_osc(ByVal iSynth As Integer, ByVal iOSC As Integer)
-        byteData(&H102 + iSynth * &H114 + 2) = iOSC
+        byteData(PartBase + iSynth * PartSize + 2) = iOSC
     End Sub
 
     Private Sub ComboBox2osc_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2osc.SelectedIndexChanged
@@ -1592,7 +1556,7 @@ Public Class Form1
         If MsgBoxResult.Cancel = MsgBox("停止・再生のMIDIメッセージを送りますが、正しく動作しない可能性があります。実行しますか？", MsgBoxStyle.OkCancel, "?") Then
             Exit Sub
         End If
-        sendBytes(&HFA)
+        sendBytes(SystemStatus.Start)
 
     End Sub
 
@@ -1862,7 +1826,7 @@ Public Class Form1
         If MsgBoxResult.Cancel = MsgBox("停止・再生のMIDIメッセージを送りますが、正しく動作しない可能性があります。実行しますか？", MsgBoxStyle.OkCancel, "?") Then
             Exit Sub
         End If
-        sendBytes(&HFC)
+        sendBytes(SystemStatus.Stop)
     End Sub
 
     ''' <summary>
@@ -1992,15 +1956,12 @@ Public Class Form1
     ''' gResolution, gTrackCount, gFirstMeasure and gHasNoteTrack for Form3SMFREAD.
     ''' </summary>
     Private Function analyze_smf(ByRef mididata As MidiData) As String
-        Dim analyzestr As String = ""
         Dim trk As NextMidi.Data.Track.MidiTrack
 
         Dim x As Integer
         Dim measure As Integer
         Dim imintick As Integer
         Dim imaxtick As Integer
-        Dim mintick As Integer
-        Dim maxtick As Integer
 
         Dim bytedata As Byte
         Dim bytedatamin As Byte
@@ -2083,10 +2044,7 @@ Public Class Form1
             x = x + 1
         Next
 
-        analyzestr = resultStr
-
-
-        Return analyzestr
+        Return resultStr
     End Function
 
     ''' <summary>
@@ -2151,7 +2109,6 @@ Public Class Form1
             outport = New MidiOutPort(ListBox3_MIDIOUT.SelectedItem.ToString)
         Else
             outport.Close()
-            outport = Nothing
             outport = New MidiOutPort(ListBox3_MIDIOUT.SelectedItem.ToString)
 
         End If
@@ -2186,18 +2143,14 @@ Public Class Form1
     ''' appended to bytereceive as part of a dump.
     ''' </summary>
     Sub MidiExclusiveReceive(ByVal sender As System.Object, ByVal e As LongMsgReceivedEventArgs)
-        Dim bHasFinished As Boolean = False
         Dim bIsStatusReply As Boolean = False
-        Dim imidx As Integer
         Dim iBufferIndex As Integer
         Dim i As Integer
         ReceivingHasError = False
-        imidx = 0
 
         ' Any message containing F7 restarts the write position at 0.
         If InStr(1, e.Message, "F7") > 0 Then
             incounter = 0
-            bHasFinished = True
         End If
         ' This is the universal identity reply to the request sent by Button6_Connect_Click.
         If InStr(1, e.Message, "F0 7E 00 06 02 42 69 00 00 00 04 00 01 00 F7") > 0 Then
@@ -2270,7 +2223,6 @@ Public Class Form1
     Dim ReceivingMessage As String = "接続されていません（会話できていません）"
     Dim ReceivingHasError As Boolean = False
     Dim bytereceive(999999) As Byte
-    Dim pointer As Integer
     Dim bytelength As Integer
     ''' <summary>
     ''' Set when a full dump has arrived and checked by Button6_Initializer_Click.

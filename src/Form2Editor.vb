@@ -40,7 +40,7 @@ Public Class Form2Editor
             ' range is not empty.
             If f > t Then
                 If f < 7 Then
-                    NumericUpDown1measureTo.Value = CInt(f + 1)
+                    NumericUpDown1measureTo.Value = f + 1
                 End If
             End If
         Else
@@ -91,7 +91,6 @@ Public Class Form2Editor
         Dim gate As Integer
         Dim bnote As Integer
         Dim anote As Integer
-        Dim mtoggle(8) As Boolean
         Dim j As Integer
         Dim k As Integer
         Dim adr As Integer
@@ -119,13 +118,13 @@ Public Class Form2Editor
         anote = bnote
 
         If CheckBox1alternate5thup.Checked = True Then
-            anote = CInt(ComboBox1alternatenote.SelectedIndex)
+            anote = ComboBox1alternatenote.SelectedIndex
         End If
 
         ' This check runs after the fifth check, so octave-up wins if both boxes are checked. For
         ' example, base 60 gives 72, and base 120 gives 132, which is capped to 127 below.
         If CheckBox1alternateoctup.Checked = True Then
-            anote = CInt(bnote + 12)
+            anote = bnote + 12
 
         End If
 
@@ -138,8 +137,6 @@ Public Class Form2Editor
         For j = 0 To 7
             If (NumericUpDown1measureFrom.Value <= j And NumericUpDown1measureTo.Value >= j And CheckBox1Measures.Checked = True) Or _
                 (CheckBox1Measures.Checked = False And NumericUpDown1measureFrom.Value = j) Then
-
-                mtoggle(j) = True
 
                 For k = 0 To 15
                     adr = j * 16 + k
@@ -185,8 +182,6 @@ Public Class Form2Editor
                         End Select
                     End If
                 Next
-            Else
-                mtoggle(j) = False
             End If
         Next
 
@@ -240,23 +235,18 @@ Public Class Form2Editor
     End Sub
 
     Private Sub Button1copy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1copy.Click
-        Dim mes As Integer
         Dim k As Integer
-        Dim i As Integer
         Dim j As Integer
         Dim copynotes(128) As Integer
         Dim copygates(128) As Integer
         Dim idx As Integer
-        Dim bases As Integer
         Dim copyfrom As Integer
         Dim copylength As Integer
         Dim copyto As Integer
         Dim copyrepeat As Boolean
         Dim adr As Integer
-        Dim count As Integer
 
         idx = 0
-        count = 0
 
         copyfrom = CInt(NumericUpDown1CopyFrom.Value)
         copylength = CInt(NumericUpDown2CopyLength.Value)
@@ -299,8 +289,6 @@ Public Class Form2Editor
                 change_data(j * 16 + k, copygates(k), copynotes(k), gSynthPart)
 
             Next
-
-            count += 1
             ' Without Repeat only one copy is made. The loop also ends once the pattern end has
             ' been reached.
             If copyrepeat = False Or adr > 127 Then

@@ -96,13 +96,10 @@ Public Class Form3SMFREAD
 
 
     Private Sub ImportSMF(ByVal StartM As Integer, ByVal LengthM As Integer, ByVal trackNo As Integer, ByVal chNo As Integer)
-        Dim Timbase As Integer
         Dim countnote(128) As Integer
         Dim counttrack As Integer
-        Dim counttrack2 As Integer
         Dim msr As Integer
         Dim gate As Integer
-        Dim gattimber As Integer
         Dim putpos As Integer
         Dim max As Integer
         Dim maxpos As Integer

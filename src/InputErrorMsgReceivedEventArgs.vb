@@ -26,8 +26,7 @@ Public NotInheritable Class InputErrorMsgReceivedEventArgs
         Get
             ' The text is looked up on each read. If winmm has no text for the code, the number
             ' itself is returned as a string.
-            Dim msg As String = MidiHelpers.GetInputErrorString(_Code)
-            Return msg
+            Return MidiHelpers.GetInputErrorString(_Code)
         End Get
     End Property
 

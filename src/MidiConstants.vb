@@ -1,7 +1,5 @@
 Public Module MidiConstants
 
-    Private Const HexChars As String = "0123456789ABCDEF"
-
     Friend Const MMRESULT_NOERROR As UInteger = 0
     Public Const BufferSize As Integer = 512
     Public Const BufferCount As Integer = 64

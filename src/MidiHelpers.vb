@@ -225,8 +225,8 @@ Public Module MidiHelpers
         If input Is Nothing Then Throw New ArgumentNullException("input")
         ' Get a collection of device names
         Dim midiInStr As StringCollection = MidiInputDevNames
-        ' Returns -1 when there are no input devices.
-        If midiInStr Is Nothing Then Return -1
+        ' Returns NoDevice (-1) when there are no input devices.
+        If midiInStr Is Nothing Then Return NoDevice
         Dim val As String
         Dim em As StringEnumerator = midiInStr.GetEnumerator()
         While em.MoveNext()
@@ -242,7 +242,7 @@ Public Module MidiHelpers
 
         End While
 
-        Return -1
+        Return NoDevice
 
     End Function
 
@@ -255,8 +255,8 @@ Public Module MidiHelpers
         If input Is Nothing Then Throw New ArgumentNullException("input")
         ' Get a collection of device names
         Dim midiInStr As StringCollection = MidiOutputDevNames
-        ' Returns -1 when there are no output devices.
-        If midiInStr Is Nothing Then Return -1
+        ' Returns NoDevice (-1) when there are no output devices.
+        If midiInStr Is Nothing Then Return NoDevice
         Dim val As String
         Dim em As StringEnumerator = midiInStr.GetEnumerator()
         While em.MoveNext()
@@ -269,7 +269,7 @@ Public Module MidiHelpers
 
         End While
 
-        Return -1
+        Return NoDevice
 
     End Function
 

@@ -91,7 +91,7 @@ Public Class MidiInputDevice
             ' is ignored. Caps is cleared first so Name is not stale if opening fails.
             Caps = New MIDIINCAPS
             Dim ret As MMRESULT = DeviceHandle.InputOpen(devId, MidiInProc)
-            If CInt(ret) = MMRESULT_NOERROR Then
+            If ret = MMRESULT.NOERROR Then
                 ' Caps is read through the open handle.
                 Caps = MidiHelpers.GetInDevCaps(Handle)
                 'Add buffer to input device
@@ -238,7 +238,7 @@ Public Class MidiInputDevice
             Case MidiEvent.System
                 ' Clock bytes go to TimingClockReceived only while MidiClockEnabled is set;
                 ' otherwise they are raised as system messages.
-                If value1 = &HF8 AndAlso MidiClockEnabled Then
+                If value1 = SystemStatus.TimingClock AndAlso MidiClockEnabled Then
                     OnTimingClockReceived(EventArgs.Empty)
                 Else
                     Dim e As New SystemMsgReceivedEventArgs(value1, value2)

@@ -27,8 +27,7 @@ Public NotInheritable Class OutputErrorMsgReceivedEventArgs
         Get
             ' The text is looked up on each read. If winmm has no text for the code, the number
             ' itself is returned as a string.
-            Dim msg As String = MidiHelpers.GetOutputErrorString(_Code)
-            Return msg
+            Return MidiHelpers.GetOutputErrorString(_Code)
         End Get
     End Property
 

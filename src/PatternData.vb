@@ -35,8 +35,8 @@ Public Module PatternData
     ' A synth part p (0 to 4) has a block of &H114 bytes at &H102 + p * &H114. Step s (0 to 127)
     ' keeps its note at block + &H14 + s and its gate, a gatetable index, at block + &H94 + s.
     ' Note 128 is an empty step.
-    Private Const PartBase As Integer = &H102
-    Private Const PartSize As Integer = &H114
+    Friend Const PartBase As Integer = &H102
+    Friend Const PartSize As Integer = &H114
     Private Const NoteOffset As Integer = &H14
     Private Const GateOffset As Integer = &H94
 

@@ -66,19 +66,19 @@ Friend NotInheritable Class HMIDIIN
 
         ' The same HeaderSize is used for prepare, add and unprepare, because winmm expects the
         ' size of the header that was prepared.
-        Return NativeMethods.midiInUnprepareHeader(handle, obj, CType(HeaderSize, Integer))
+        Return NativeMethods.midiInUnprepareHeader(handle, obj, HeaderSize)
 
     End Function
 
     Public Function PrepareHeader(obj As IntPtr) As MMRESULT
 
-        Return NativeMethods.midiInPrepareHeader(handle, obj, CInt(HeaderSize))
+        Return NativeMethods.midiInPrepareHeader(handle, obj, HeaderSize)
 
     End Function
 
     Public Function AddBuffer(obj As IntPtr) As MMRESULT
 
-        Return NativeMethods.midiInAddBuffer(handle, obj, CInt(HeaderSize))
+        Return NativeMethods.midiInAddBuffer(handle, obj, HeaderSize)
 
     End Function
 
